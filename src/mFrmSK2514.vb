@@ -48,6 +48,19 @@ Public Class mFrmSK2514
         Application.Run(New mFrmSK2514)
     End Sub
 
+    ''' <summary>
+    ''' Mono ignores WM_CLOSE on a disabled form, and this form is always disabled; .NET closes it.
+    ''' Mono also loses the end of the program when this form closes inside the dialog's modal loop,
+    ''' so a close asked there is left to Shown, which closes this form once the dialog returns.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        If m.Msg = &H10 Then
+            If gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.Modal Then Exit Sub
+            Me.Enabled = True
+        End If
+        MyBase.WndProc(m)
+    End Sub
+
     Private Sub mFrmSK2514_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' The operator (five digits, e.g. 42 as "00042"), the level and the last CSV folder are
         ' put back into Xml初期設定 before psb共通終了 is called.
@@ -170,6 +183,8 @@ Public Class mFrmSK2514
 
         '画面定義XMLファイルを読込
         Call subXml_画面定義_Read()
+        ' A broken definition file has closed the form, and FormClosed has dropped the shared objects.
+        If Me.IsDisposed Then Exit Sub
 
         Call gobjSystm.subシステム_Clear_All()
         ' The company key is set before fncシステム_get. The period start and closing day it returns
@@ -203,6 +218,8 @@ Public Class mFrmSK2514
     '*********************************************************************************
     Private Sub FrmSK2514_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim intI As Integer
+        ' Mono still raises Shown after Load has closed the form (a broken definition file).
+        If Me.IsDisposed Then Exit Sub
 
         ' The print-range dialog is the working screen. Its events are hooked up before ShowDialog
         ' so they reach this class. When the dialog closes, this form closes too.
