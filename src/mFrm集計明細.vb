@@ -84,7 +84,12 @@ Namespace Global.Frm集計明細
             mudtKISETU_SET = New Integer() {} : mintKISETU_Free_MAX = 0 : mblnKisetuFree = False
         End Sub
 
-        Private Sub mFrm集計明細_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        'Shown comes only the first time; every pass shows the form again
+        Private Sub mFrm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+            If Me.Visible Then Me.BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
+        End Sub
+
+        Private Sub sub集計実行()
             Me.Refresh()
             Try
                 Using cmd As NpgsqlCommand = fnc集計SQL()

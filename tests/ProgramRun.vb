@@ -23,6 +23,7 @@ Public Class ProgramRun
     Private mintNext As Integer
     Private mFailure As String
     Private mDeadline As Date
+    Private mblnPosted As Boolean
     Private Shared mCurrent As ProgramRun
 
     Shared Sub New()
@@ -148,13 +149,19 @@ Public Class ProgramRun
         ElseIf Now > mDeadline Then
             Fail("Timed out at step " & mintNext & " with " & If(top Is Nothing, "no window", "'" & top.Text & "'") & " on top")
             If top IsNot Nothing Then top.Close() Else Application.ExitThread()
-        ElseIf mintNext < mSteps.Count AndAlso mSteps(mintNext).Key.Invoke() Then
+        ElseIf Not mblnPosted AndAlso mintNext < mSteps.Count AndAlso mSteps(mintNext).Key.Invoke() Then
+            ' Posted, not run here: Mono fires no tick while a tick handler waits in a modal window.
+            Dim act As Action = mSteps(mintNext).Value
             mintNext += 1
-            Try
-                mSteps(mintNext - 1).Value.Invoke()
-            Catch ex As Exception
-                Fail(ex.ToString())
-            End Try
+            mblnPosted = True
+            top.BeginInvoke(New MethodInvoker(Sub()
+                                                  mblnPosted = False
+                                                  Try
+                                                      act()
+                                                  Catch ex As Exception
+                                                      Fail(ex.ToString())
+                                                  End Try
+                                              End Sub))
         End If
     End Sub
 End Class

@@ -1,0 +1,65 @@
+Imports SK2514
+
+Public Class WeeklyCsvTests
+
+    Private ReadOnly mstrCsv As String = Path.Combine(Path.GetTempPath(), "sk2514_test.csv")
+
+    Public Sub New()
+        ProgramRun.ResetFiles()
+        Db.ResetMasters()
+        If File.Exists(mstrCsv) Then File.Delete(mstrCsv)
+    End Sub
+
+    ''' <summary>Sales (date, store, department, season, sales, loss) and stock movements (date, store, department, season, kind, amount).</summary>
+    Private Shared Sub AddData(ByVal sales As String, ByVal stock As String)
+        If sales <> "" Then Db.Exec("INSERT INTO URTZM (HDATE, TENPO, BUMON, KISETU, URKEI, UNEBIK) VALUES " & sales)
+        If stock <> "" Then Db.Exec("INSERT INTO ZAIKZ (HDATE, TENPO, BUMON, KISETU, KBN, UKEI) VALUES " & stock)
+    End Sub
+
+    ''' <summary>Ticks the stores and seasons, sets the base date, presses F8 and saves the CSV, then F1.</summary>
+    Private Function RunF8(ByVal stores() As Integer, ByVal seasons() As Integer, Optional ByVal baseDate As String = "2026/12/16",
+                           Optional ByVal saveAs As Action(Of Form) = Nothing) As ProgramRun
+        Dim run As New ProgramRun
+        run.OnForm("店舗選択", Sub(f) ProgramRun.Tick(f, stores)) _
+           .OnDialog(Sub()
+                         gFrmプリント範囲.txt店舗From.Focus()
+                         gFrmプリント範囲.txt季節From.Focus()
+                     End Sub) _
+           .OnForm("シーズン選択", Sub(f) ProgramRun.Tick(f, seasons)) _
+           .OnDialog(Sub()
+                         gFrmプリント範囲.txt日付From.Text = baseDate
+                         ProgramRun.Key(Keys.F8)
+                     End Sub)
+        If saveAs IsNot Nothing Then run.OnForm("週間店舗分析ＣＳＶ書出し", saveAs)
+        run.OnDialog(Sub() ProgramRun.Key(Keys.F1)).Run()
+        Return run
+    End Function
+
+    Private Function Csv() As String
+        Return File.ReadAllText(mstrCsv, ProgramRun.Shift_JIS)
+    End Function
+
+    <Fact>
+    Public Sub F8_WritesTheWeeklyCsvFromBothWeeksLossAndStock()
+        ' Base date Wed 2026/12/16, weeks from Monday: base week 12/14-12/20, earlier week 12/07-12/13.
+        AddData("(20261208, 1, 10, 1, 100000, 0), (20261215, 1, 10, 1, 300000, 5000), (20261216, 3, 20, 1, 120000, 0)," &
+                "(20261217, 3, 30, 1, 60000, 2000), (20261221, 1, 10, 1, 999000, 0), (20261215, 1, 10, 2, 777000, 0)",
+                "(20261201, 1, 10, 1, 1, 500000), (20261210, 1, 10, 1, 11, 100000), (20261216, 3, 20, 1, 7, 240000)," &
+                "(20261218, 3, 20, 1, 1, 999000), (20261205, 3, 20, 1, 5, 888000)")
+
+        RunF8({1, 3}, {1}, saveAs:=Sub(f) ProgramRun.SaveAs(f, mstrCsv))
+
+        Assert.Equal(String.Join(vbCrLf,
+            "週間店舗分析(SK2514)", "",
+            "アイテム,,1:本店,3:駅前店,88888:その他,99999:店舗合計,",
+            "10:婦人,～２Ｗ売上,100,0,0,100,", ",～１Ｗ売上,300,0,0,300,", ",ロス,-5,0,0,-5,",
+            ",売上構成比,100.00,0.00,0.00,62.50,", ",在庫額,400,0,0,400,", ",在庫回転,9,0,0,9,",
+            "20:紳士,～２Ｗ売上,0,0,0,0,", ",～１Ｗ売上,0,120,0,120,", ",ロス,0,0,0,0,",
+            ",売上構成比,0.00,66.67,0.00,25.00,", ",在庫額,0,240,0,240,", ",在庫回転,0,14,0,14,",
+            "88888:その他,～２Ｗ売上,0,0,0,0,", ",～１Ｗ売上,0,60,0,0,", ",ロス,0,-2,0,0,",
+            ",売上構成比,0.00,33.33,0.00,0.00,", ",在庫額,0,0,0,0,", ",在庫回転,0,0,0,0,",
+            "99999:アイテム合計,～２Ｗ売上,100,0,0,100,", ",～１Ｗ売上,300,180,0,480,", ",ロス,-5,-2,0,-7,",
+            ",売上構成比,62.50,37.50,0.00,100.00,", ",在庫額,400,240,0,640,", ",在庫回転,9,9,0,9,") & vbCrLf, Csv())
+    End Sub
+
+End Class
