@@ -62,4 +62,81 @@ Public Class WeeklyCsvTests
             ",売上構成比,62.50,37.50,0.00,100.00,", ",在庫額,400,240,0,640,", ",在庫回転,9,9,0,9,") & vbCrLf, Csv())
     End Sub
 
+    <Fact>
+    Public Sub F8_StoreAndSeasonTicksLimitTheData_NothingTickedMatchesNothing()
+        AddData("(20261215, 1, 10, 1, 100000, 0), (20261215, 3, 10, 1, 200000, 0), (20261215, 3, 10, 2, 400000, 0)", "")
+
+        RunF8({3}, {2}, saveAs:=Sub(f) ProgramRun.SaveAs(f, mstrCsv))
+        Assert.Contains("10:婦人,～２Ｗ売上,0,0,0," & vbCrLf & ",～１Ｗ売上,400,0,400," & vbCrLf, Csv())
+        File.Delete(mstrCsv)
+
+        RunF8({1, 3}, {}, saveAs:=Sub(f) ProgramRun.SaveAs(f, mstrCsv))
+        Assert.Contains("99999:アイテム合計,～２Ｗ売上,0,0,0,0," & vbCrLf & ",～１Ｗ売上,0,0,0,0," & vbCrLf, Csv())
+    End Sub
+
+    <Fact>
+    Public Sub F8_NumericRangeOfAnItemWithFlag1FiltersItsColumn()
+        ' The department item shown as a range box (flag 1, To box), set to 20-20.
+        ProgramRun.EditDefinition(Function(d)
+                                      d.Xml部門 = d.Xml部門.Replace("部門*:      　 ,0000,", "部門*:      　 ,0001,")
+                                      Return d
+                                  End Function)
+        Db.ResetMasters()
+        AddData("(20261215, 1, 10, 1, 100000, 0), (20261215, 1, 20, 1, 200000, 0)", "")
+        Dim run As New ProgramRun
+        run.OnForm("店舗選択", Sub(f) ProgramRun.Tick(f, 1)) _
+           .OnDialog(Sub()
+                         gFrmプリント範囲.txt店舗From.Focus()
+                         gFrmプリント範囲.txt季節From.Focus()
+                     End Sub) _
+           .OnForm("シーズン選択", Sub(f) ProgramRun.Tick(f, 1)) _
+           .OnDialog(Sub()
+                         gFrmプリント範囲.txt日付From.Text = "2026/12/16"
+                         gFrmプリント範囲.txt部門From.Text = "20"
+                         gFrmプリント範囲.txt部門To.Text = "20"
+                         ProgramRun.Key(Keys.F8)
+                     End Sub) _
+           .OnForm("週間店舗分析ＣＳＶ書出し", Sub(f) ProgramRun.SaveAs(f, mstrCsv)) _
+           .OnDialog(Sub() ProgramRun.Key(Keys.F1)).Run()
+
+        Assert.Contains("10:婦人,～２Ｗ売上,0,0,0," & vbCrLf & ",～１Ｗ売上,0,0,0," & vbCrLf, Csv())
+        Assert.Contains("20:紳士,～２Ｗ売上,0,0,0," & vbCrLf & ",～１Ｗ売上,200,0,200," & vbCrLf, Csv())
+    End Sub
+
+    <Fact>
+    Public Sub F8_SaveDialogCancelled_ShowsMessage21AndWritesNothing()
+        AddData("(20261215, 1, 10, 1, 100000, 0)", "")
+        Dim run As ProgramRun = RunF8({1}, {1}, saveAs:=Sub(f) ProgramRun.Press(f, "Cancel"))
+        Assert.Contains("キャンセルしました。", run.FooterMessages)
+        Assert.False(File.Exists(mstrCsv))
+    End Sub
+
+    <Fact>
+    Public Sub F8_NoDepartmentStorePair_PutsEverythingUnderその他AndTheTotals()
+        ' Message 15 needs an empty gdtbMain, but the four その他/total rows are always made.
+        Db.Exec("TRUNCATE BUMON")
+        AddData("(20261215, 1, 10, 1, 100000, 0)", "")
+        Dim run As ProgramRun = RunF8({1}, {1}, saveAs:=Sub(f) ProgramRun.SaveAs(f, mstrCsv))
+        Assert.Empty(run.Messages)
+        Assert.Equal(String.Join(vbCrLf,
+            "週間店舗分析(SK2514)", "", "アイテム,,88888:その他,99999:店舗合計,",
+            "88888:その他,～２Ｗ売上,0,0,", ",～１Ｗ売上,100,0,", ",ロス,0,0,", ",売上構成比,0.00,0.00,", ",在庫額,0,0,", ",在庫回転,0,0,",
+            "99999:アイテム合計,～２Ｗ売上,0,0,", ",～１Ｗ売上,0,100,", ",ロス,0,0,", ",売上構成比,0.00,100.00,", ",在庫額,0,0,", ",在庫回転,0,0,") & vbCrLf,
+            Csv())
+    End Sub
+
+    <Fact>
+    Public Sub F8_DatabaseErrorInAPass_StopsTheRunWithoutCsv()
+        AddData("(20261215, 1, 10, 1, 100000, 0)", "")
+        Db.Exec("ALTER TABLE ZAIKZ RENAME TO ZAIKZ_AWAY")
+        Try
+            Dim run As ProgramRun = RunF8({1}, {1})
+            Assert.Single(run.Messages)
+            Assert.Contains("zaikz", run.Messages(0))
+        Finally
+            Db.Exec("ALTER TABLE ZAIKZ_AWAY RENAME TO ZAIKZ")
+        End Try
+        Assert.False(File.Exists(mstrCsv))
+    End Sub
+
 End Class
