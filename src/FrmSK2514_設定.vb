@@ -14,7 +14,7 @@ Public Class FrmSK2514_設定
     Private ReadOnly mstrFile As String = gstrAPL_PATH & gFrmプリント範囲.mstr画面定義_File
     Private ReadOnly dgv設定 As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False, _
                                                       .RowHeadersVisible = False}
-    Private mXml画面定義 As Object
+    Private mXml画面定義 As mFrmSK2514.XmlData
 
     Public Sub New()
         Me.Text = gstrPGMID & " 設定"
@@ -36,7 +36,7 @@ Public Class FrmSK2514_設定
         dgv設定.Columns(0).Width = 160
         dgv設定.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
         Using srReader As New StreamReader(mstrFile, Shift_JIS)
-            mXml画面定義 = serializer.Deserialize(srReader)
+            mXml画面定義 = CType(serializer.Deserialize(srReader), mFrmSK2514.XmlData)
         End Using
         For Each fld As FieldInfo In GetType(mFrmSK2514.XmlData).GetFields()
             dgv設定.Rows.Add(fld.Name, fld.GetValue(mXml画面定義))
@@ -44,12 +44,14 @@ Public Class FrmSK2514_設定
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs)
+        ' A ValueType box is changed in place (an Object one would be copied on each call).
+        Dim objData As ValueType = mXml画面定義
         dgv設定.EndEdit()
         For Each row As DataGridViewRow In dgv設定.Rows
-            GetType(mFrmSK2514.XmlData).GetField(CStr(row.Cells(0).Value)).SetValue(mXml画面定義, CStr(row.Cells(1).Value))
+            GetType(mFrmSK2514.XmlData).GetField(CStr(row.Cells(0).Value)).SetValue(objData, CStr(row.Cells(1).Value))
         Next
         Using srWriter As New StreamWriter(mstrFile, False, Shift_JIS)
-            serializer.Serialize(srWriter, mXml画面定義)
+            serializer.Serialize(srWriter, objData)
         End Using
         Me.DialogResult = DialogResult.OK
     End Sub
