@@ -128,7 +128,7 @@ Public Class clsCommDB
                 srWriter.Write(strData & vbCrLf)
             End Using
             Return True
-        Catch ex As IOException
+        Catch ex As Exception
             Return False
         End Try
     End Function

@@ -9,25 +9,24 @@ Public Class DialogTests
         Db.ResetMasters()
     End Sub
 
+    ''' <summary>Types the base date into its box and leaves it for the store box.</summary>
+    Private Shared Sub EnterBaseDate(ByVal text As String)
+        gFrmプリント範囲.txt日付From.Focus()
+        gFrmプリント範囲.txt日付From.Text = text
+        gFrmプリント範囲.txt店舗From.Focus()
+    End Sub
+
     <Fact>
     Public Sub WrongBaseDate_SetsTheErrorFlag_F8ShowsMessage17_CorrectingClearsIt()
         Dim flags As New List(Of Boolean), aggregated As Boolean = True
         Dim run As New ProgramRun
         run.OnForm("店舗選択", Sub(f) ProgramRun.Tick(f, 1)) _
-           .OnDialog(Sub()
-                         gFrmプリント範囲.txt日付From.Focus()
-                         gFrmプリント範囲.txt日付From.Text = "2026/13/45"
-                         gFrmプリント範囲.txt店舗From.Focus()
-                     End Sub) _
+           .OnDialog(Sub() EnterBaseDate("2026/13/45")) _
            .OnDialog(Sub()
                          flags.Add(gFrmプリント範囲.mblnERR_On)
                          ProgramRun.Key(Keys.F8)
                      End Sub) _
-           .OnDialog(Sub()
-                         gFrmプリント範囲.txt日付From.Focus()
-                         gFrmプリント範囲.txt日付From.Text = "2026/12/16"
-                         gFrmプリント範囲.txt店舗From.Focus()
-                     End Sub) _
+           .OnDialog(Sub() EnterBaseDate("2026/12/16")) _
            .OnDialog(Sub()
                          flags.Add(gFrmプリント範囲.mblnERR_On)
                          aggregated = gFrm集計明細.gudtOutTable_1 IsNot Nothing
@@ -46,11 +45,7 @@ Public Class DialogTests
         Dim dateText As String = Nothing, errorOn As Boolean = True
         Dim run As New ProgramRun
         run.OnForm("店舗選択", Sub(f) ProgramRun.Tick(f, 1)) _
-           .OnDialog(Sub()
-                         gFrmプリント範囲.txt日付From.Focus()
-                         gFrmプリント範囲.txt日付From.Text = "x"
-                         gFrmプリント範囲.txt店舗From.Focus()
-                     End Sub) _
+           .OnDialog(Sub() EnterBaseDate("x")) _
            .OnDialog(Sub() ProgramRun.Key(Keys.F3)) _
            .OnForm("店舗選択", Sub(f) f.Close()) _
            .OnDialog(Sub()
