@@ -229,9 +229,7 @@ Namespace Global.Frmプリント範囲
         End Sub
 
         Private Sub txt_Leave(ByVal sender As Object, ByVal e As EventArgs)
-            If Not mblnChk_Cancel Then
-                sub入力チェック()
-            End If
+            sub入力チェック()
             RaiseEvent Frmプリント範囲_Lost(CInt(CType(sender, Control).Tag))
         End Sub
 
@@ -250,11 +248,12 @@ Namespace Global.Frmプリント範囲
         End Sub
 
         ''' <summary>
-        ''' Checks the shown boxes: a date item must hold a date, a numeric item a whole number with
+        ''' Unless 中止 has just been pressed, checks the shown boxes: a date item must hold a date, a numeric item a whole number with
         ''' From not over To; free-selection items and the text item 品番 are not checked. The first
         ''' wrong item's Memo1 goes to the footer.
         ''' </summary>
         Private Sub sub入力チェック()
+            If mblnChk_Cancel Then Exit Sub
             Dim strMsg As String = Nothing
             Dim lngFrom, lngTo As Long
             For i As Integer = 1 To 23
@@ -314,9 +313,7 @@ Namespace Global.Frmプリント範囲
                     End If
                 Case 1
                 Case Else
-                    If Not mblnChk_Cancel Then
-                        sub入力チェック()
-                    End If
+                    sub入力チェック()
             End Select
             RaiseEvent Frmプリント範囲_Out(intKey)
         End Sub
