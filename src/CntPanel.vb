@@ -92,7 +92,7 @@ Namespace Global.Frmプリント範囲
             mcntFPintPbar(1) = 0
         End Sub
 
-        '1: キー表示, 5: メッセージ, 6: プログレスバー
+        '1: キー表示(有効・無効は subEnabled), 5: メッセージ, 6: プログレスバー
         Public Sub cntsubFP_Disp(ByVal intType As Integer)
             Select Case intType
                 Case 1
@@ -101,7 +101,6 @@ Namespace Global.Frmプリント範囲
                         mbtnFunc(i).BackColor = mcntFPcolBColor(i)
                         mbtnFunc(i).ForeColor = mcntFPcolFColor(i)
                     Next
-                    subEnabled(mcntFPintF_FUNC)
                 Case 5
                     mlblMsg.Text = mcntFPstrMsg
                 Case 6

@@ -37,11 +37,21 @@ Namespace Global.Frm集計明細
         Public gstrHINBANTo As String
 
         '自由選択
-        Public mudtTENPO_SET() As Integer, mintTENPO_Free_MAX As Integer, mblnTenpoFree As Boolean
-        Public mudtBUMON_SET() As Integer, mintBUMON_Free_MAX As Integer, mblnBumonFree As Boolean
-        Public mudtSIIRE_SET() As Integer, mintSIIRE_Free_MAX As Integer, mblnSiireFree As Boolean
-        Public mudtMAKER_SET() As Integer, mintMAKER_Free_MAX As Integer, mblnMakerFree As Boolean
-        Public mudtKISETU_SET() As Integer, mintKISETU_Free_MAX As Integer, mblnKisetuFree As Boolean
+        Public mudtTENPO_SET() As Integer
+        Public mintTENPO_Free_MAX As Integer
+        Public mblnTenpoFree As Boolean
+        Public mudtBUMON_SET() As Integer
+        Public mintBUMON_Free_MAX As Integer
+        Public mblnBumonFree As Boolean
+        Public mudtSIIRE_SET() As Integer
+        Public mintSIIRE_Free_MAX As Integer
+        Public mblnSiireFree As Boolean
+        Public mudtMAKER_SET() As Integer
+        Public mintMAKER_Free_MAX As Integer
+        Public mblnMakerFree As Boolean
+        Public mudtKISETU_SET() As Integer
+        Public mintKISETU_Free_MAX As Integer
+        Public mblnKisetuFree As Boolean
 
         Public gintDataTableNo As Integer
         Public gintBaraType As Integer
@@ -77,11 +87,21 @@ Namespace Global.Frm集計明細
             Next
             gstrHINBANFrom = ""
             gstrHINBANTo = ""
-            mudtTENPO_SET = New Integer() {} : mintTENPO_Free_MAX = 0 : mblnTenpoFree = False
-            mudtBUMON_SET = New Integer() {} : mintBUMON_Free_MAX = 0 : mblnBumonFree = False
-            mudtSIIRE_SET = New Integer() {} : mintSIIRE_Free_MAX = 0 : mblnSiireFree = False
-            mudtMAKER_SET = New Integer() {} : mintMAKER_Free_MAX = 0 : mblnMakerFree = False
-            mudtKISETU_SET = New Integer() {} : mintKISETU_Free_MAX = 0 : mblnKisetuFree = False
+            mudtTENPO_SET = New Integer() {}
+            mintTENPO_Free_MAX = 0
+            mblnTenpoFree = False
+            mudtBUMON_SET = New Integer() {}
+            mintBUMON_Free_MAX = 0
+            mblnBumonFree = False
+            mudtSIIRE_SET = New Integer() {}
+            mintSIIRE_Free_MAX = 0
+            mblnSiireFree = False
+            mudtMAKER_SET = New Integer() {}
+            mintMAKER_Free_MAX = 0
+            mblnMakerFree = False
+            mudtKISETU_SET = New Integer() {}
+            mintKISETU_Free_MAX = 0
+            mblnKisetuFree = False
         End Sub
 
         'Shown comes only the first time; every pass shows the form again
@@ -138,9 +158,15 @@ Namespace Global.Frm集計明細
                 If Not gPara明細(intMeisai).blnGetFlag Then Continue For
                 Dim strMeasure As String
                 Select Case intMeisai
-                    Case 3 : strMeasure = "UKEI" : strTable = "ZAIKZ"
-                    Case 4 : strMeasure = "URKEI" : strTable = "URTZM"
-                    Case Else : strMeasure = "UNEBIK" : strTable = "URTZM"
+                    Case 3
+                        strMeasure = "UKEI"
+                        strTable = "ZAIKZ"
+                    Case 4
+                        strMeasure = "URKEI"
+                        strTable = "URTZM"
+                    Case Else
+                        strMeasure = "UNEBIK"
+                        strTable = "URTZM"
                 End Select
                 If gPara取得(51).blnGetFlag Then strSelect = strSelect & "COALESCE(SUM(" & strMeasure & "), 0) AS URIALL_" & strMeasure & ", "
                 If gPara取得(25).blnGetFlag Then strSelect = strSelect & "COALESCE(SUM(" & strMeasure & "), 0) AS URI_N_" & strMeasure & ", "
@@ -148,7 +174,9 @@ Namespace Global.Frm集計明細
                     Dim strCase As String = ""
                     For i = 1 To 40
                         If gPara取得(i).blnGetFlag AndAlso gPara取得(i).intTotal41 <> 0 Then
-                            strCase = strCase & " WHEN " & i & " THEN " & gPara取得(i).intTotal41 & " * " & strMeasure
+                            strCase = strCase & " WHEN @k" & i & " THEN @w" & i & " * " & strMeasure
+                            cmd.Parameters.AddWithValue("k" & i, i)
+                            cmd.Parameters.AddWithValue("w" & i, gPara取得(i).intTotal41)
                         End If
                     Next
                     strSelect = strSelect & "COALESCE(SUM(CASE KBN" & strCase & " ELSE 0 END), 0) AS TOT1_" & strMeasure & ", "
@@ -161,11 +189,31 @@ Namespace Global.Frm集計明細
                 Dim intSet() As Integer = Nothing
                 Dim intMax As Integer
                 Select Case i
-                    Case 3 : If mblnTenpoFree Then intSet = mudtTENPO_SET : intMax = mintTENPO_Free_MAX
-                    Case 6 : If mblnBumonFree Then intSet = mudtBUMON_SET : intMax = mintBUMON_Free_MAX
-                    Case 7 : If mblnSiireFree Then intSet = mudtSIIRE_SET : intMax = mintSIIRE_Free_MAX
-                    Case 8 : If mblnMakerFree Then intSet = mudtMAKER_SET : intMax = mintMAKER_Free_MAX
-                    Case 29 : If mblnKisetuFree Then intSet = mudtKISETU_SET : intMax = mintKISETU_Free_MAX
+                    Case 3
+                        If mblnTenpoFree Then
+                            intSet = mudtTENPO_SET
+                            intMax = mintTENPO_Free_MAX
+                        End If
+                    Case 6
+                        If mblnBumonFree Then
+                            intSet = mudtBUMON_SET
+                            intMax = mintBUMON_Free_MAX
+                        End If
+                    Case 7
+                        If mblnSiireFree Then
+                            intSet = mudtSIIRE_SET
+                            intMax = mintSIIRE_Free_MAX
+                        End If
+                    Case 8
+                        If mblnMakerFree Then
+                            intSet = mudtMAKER_SET
+                            intMax = mintMAKER_Free_MAX
+                        End If
+                    Case 29
+                        If mblnKisetuFree Then
+                            intSet = mudtKISETU_SET
+                            intMax = mintKISETU_Free_MAX
+                        End If
                 End Select
                 If i = 1 AndAlso gintBaraType = 1 Then
                     '在庫は基準日までの累計

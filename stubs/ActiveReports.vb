@@ -58,10 +58,9 @@ Namespace DataDynamics.ActiveReports
         Public Event Format(ByVal sender As Object, ByVal e As EventArgs)
         Public BackColor As System.Drawing.Color
         Public ReadOnly Controls As New List(Of ARControl)
-        Public ReadOnly Bookmarks As New List(Of String)
 
+        ' Bookmarks belong to a rendered report, which this stand-in does not make.
         Public Sub AddBookmark(ByVal text As String)
-            Bookmarks.Add(text)
         End Sub
     End Class
 

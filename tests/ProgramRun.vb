@@ -19,6 +19,7 @@ Public Class ProgramRun
 
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly FooterMessages As New List(Of String)
+    Public ReadOnly Windows As New List(Of String)
     Private ReadOnly mSteps As New List(Of KeyValuePair(Of Func(Of Boolean), Action))
     Private mintNext As Integer
     Private mFailure As String
@@ -92,9 +93,13 @@ Public Class ProgramRun
 
     ''' <summary>Types a file name into the save dialog and presses Save.</summary>
     Public Shared Sub SaveAs(ByVal dialog As Form, ByVal fileName As String)
-        Find(Of ComboBox)(dialog).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = fileName
+        FileNameBox(dialog).Text = fileName
         Press(dialog, "Save")
     End Sub
+
+    Public Shared Function FileNameBox(ByVal dialog As Form) As ComboBox
+        Return Find(Of ComboBox)(dialog).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox))
+    End Function
 
     Public Shared Sub Press(ByVal f As Form, ByVal caption As String)
         Find(Of Button)(f).First(Function(b) b.Text = caption).PerformClick()
@@ -143,6 +148,7 @@ Public Class ProgramRun
 
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As EventArgs)
         Dim top As Form = TopForm()
+        If top IsNot Nothing AndAlso Not Windows.Contains(top.Text) Then Windows.Add(top.Text)
         If top IsNot Nothing AndAlso top.GetType().Name = "MessageBoxForm" Then
             Messages.Add(CStr(top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(top)))
             top.Close()

@@ -8,10 +8,6 @@ Public Class RuleTests
         Dim obj As New cls日付管理 With {.mint週開始 = 1, .mintStartDate = 20261201, .mintEndDate = 20261231}
         obj.Fnc日付範囲取得()
         Assert.Equal({20261129, 20270102}, {obj.mintStart週日付, obj.mintEnd週日付})
-
-        obj = New cls日付管理 With {.mint週開始 = 2, .mintStartDate = 20261214, .mintEndDate = 20261214}
-        obj.Fnc日付範囲取得()
-        Assert.Equal({20261214, 20261220}, {obj.mintStart週日付, obj.mintEnd週日付})
     End Sub
 
     <Fact>

@@ -3,6 +3,7 @@ Imports SK2514
 Public Class WeeklyCsvTests
 
     Private ReadOnly mstrCsv As String = Path.Combine(Path.GetTempPath(), "sk2514_test.csv")
+    Private mstrEnabledButtons As String
 
     Public Sub New()
         ProgramRun.ResetFiles()
@@ -31,7 +32,10 @@ Public Class WeeklyCsvTests
                          ProgramRun.Key(Keys.F8)
                      End Sub)
         If saveAs IsNot Nothing Then run.OnForm("週間店舗分析ＣＳＶ書出し", saveAs)
-        run.OnDialog(Sub() ProgramRun.Key(Keys.F1)).Run()
+        run.OnDialog(Sub()
+                         mstrEnabledButtons = String.Join(",", ProgramRun.Find(Of Button)(gFrmプリント範囲.CntFP).Where(Function(b) b.Enabled).Select(Function(b) b.Name))
+                         ProgramRun.Key(Keys.F1)
+                     End Sub).Run()
         Return run
     End Function
 
@@ -60,6 +64,8 @@ Public Class WeeklyCsvTests
             ",売上構成比,0.00,33.33,0.00,0.00,", ",在庫額,0,0,0,0,", ",在庫回転,0,0,0,0,",
             "99999:アイテム合計,～２Ｗ売上,100,0,0,100,", ",～１Ｗ売上,300,180,0,480,", ",ロス,-5,-2,0,-7,",
             ",売上構成比,62.50,37.50,0.00,100.00,", ",在庫額,400,240,0,640,", ",在庫回転,9,9,0,9,") & vbCrLf, Csv())
+        ' After F8 each footer button is enabled exactly when its key works, as at the start.
+        Assert.Equal("btnF1,btnF3,btnF8,btnF13,btnF17", mstrEnabledButtons)
     End Sub
 
     <Fact>
@@ -106,9 +112,18 @@ Public Class WeeklyCsvTests
     <Fact>
     Public Sub F8_SaveDialogCancelled_ShowsMessage21AndWritesNothing()
         AddData("(20261215, 1, 10, 1, 100000, 0)", "")
-        Dim run As ProgramRun = RunF8({1}, {1}, saveAs:=Sub(f) ProgramRun.Press(f, "Cancel"))
+        ' The offered name, in the offered folder or, kept bare, in the current one.
+        Dim strOffered() As String = Nothing
+        Dim run As ProgramRun = RunF8({1}, {1}, saveAs:=Sub(f)
+                                                           Dim strName As String = ProgramRun.FileNameBox(f).Text
+                                                           strOffered = {Path.Combine(gobjCommDB.mstrCSV_Write_Path, strName), Path.GetFullPath(strName)}
+                                                           For Each strFile As String In strOffered
+                                                               File.Delete(strFile)
+                                                           Next
+                                                           ProgramRun.Press(f, "Cancel")
+                                                       End Sub)
         Assert.Contains("キャンセルしました。", run.FooterMessages)
-        Assert.False(File.Exists(mstrCsv))
+        Assert.False(File.Exists(strOffered(0)) OrElse File.Exists(strOffered(1)))
     End Sub
 
     <Fact>
@@ -133,10 +148,10 @@ Public Class WeeklyCsvTests
             Dim run As ProgramRun = RunF8({1}, {1})
             Assert.Single(run.Messages)
             Assert.Contains("zaikz", run.Messages(0))
+            Assert.DoesNotContain("週間店舗分析ＣＳＶ書出し", run.Windows)
         Finally
             Db.Exec("ALTER TABLE ZAIKZ_AWAY RENAME TO ZAIKZ")
         End Try
-        Assert.False(File.Exists(mstrCsv))
     End Sub
 
 End Class
