@@ -5,8 +5,8 @@ set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 if ! pg_isready -q -h localhost; then
   pg_lsclusters -h | grep -q . || pg_createcluster "$(ls /usr/lib/postgresql | sort -n | tail -1)" main
-  # a socket lock left by a server that no longer runs (its PID may now be another process) blocks the start
-  pgrep -x postgres >/dev/null || rm -f /var/run/postgresql/.s.PGSQL.*.lock
+  # a socket lock whose server no longer answers (its PID may be a dead or another process) blocks the start
+  pg_isready -q || rm -f /var/run/postgresql/.s.PGSQL.*.lock
   service postgresql start
   for _ in $(seq 30); do pg_isready -q -h localhost && break; sleep 1; done
 fi
