@@ -211,11 +211,16 @@ Namespace Global.Frmプリント範囲
 
         Private Sub sub選択群変更(ByVal blnRadio As Boolean, ByVal intGroup As Integer, ByVal intBox As Integer)
             Select Case If(blnRadio, 10, 0) + intGroup
-                Case 1 : RaiseEvent Frmプリント範囲_Chk1Chg(intBox)
-                Case 2 : RaiseEvent Frmプリント範囲_Chk2chg(intBox)
-                Case 11 : RaiseEvent Frmプリント範囲_Rbn1Chg(intBox)
-                Case 12 : RaiseEvent Frmプリント範囲_Rbn2Chg(intBox)
-                Case 13 : RaiseEvent Frmプリント範囲_Rbn3Chg(intBox)
+                Case 1
+                    RaiseEvent Frmプリント範囲_Chk1Chg(intBox)
+                Case 2
+                    RaiseEvent Frmプリント範囲_Chk2chg(intBox)
+                Case 11
+                    RaiseEvent Frmプリント範囲_Rbn1Chg(intBox)
+                Case 12
+                    RaiseEvent Frmプリント範囲_Rbn2Chg(intBox)
+                Case 13
+                    RaiseEvent Frmプリント範囲_Rbn3Chg(intBox)
             End Select
         End Sub
 
