@@ -485,31 +485,50 @@ Public Class RptSK2514_Out
     Private Sub GrpFSUB_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrpFSUB.Format
 
         '確定金額比用
-        txtUKEIF_0.Value = CDec(txtUKEI0T.Text) / CDec(txtUKEIT.Text)
-        ' Each period's share is that period's footer total divided by the seven-period total,
-        ' both read back from the footer text boxes' displayed Text. For example, a period
-        ' total of 250 against a total of 1,000 gives 0.25. Both texts must convert with CDec.
-        ' Decimal division by a zero total raises DivideByZeroException, so a group whose
-        ' received amounts sum to 0 stops rendering here.
-        txtUKEIF_1.Value = CDec(txtUKEI1T.Text) / CDec(txtUKEIT.Text)
-        txtUKEIF_2.Value = CDec(txtUKEI2T.Text) / CDec(txtUKEIT.Text)
-        txtUKEIF_3.Value = CDec(txtUKEI3T.Text) / CDec(txtUKEIT.Text)
-        txtUKEIF_4.Value = CDec(txtUKEI4T.Text) / CDec(txtUKEIT.Text)
-        txtUKEIF_5.Value = CDec(txtUKEI5T.Text) / CDec(txtUKEIT.Text)
-        txtUKEIF_6.Value = CDec(txtUKEI6T.Text) / CDec(txtUKEIT.Text)
+        If CDec(txtUKEIT.Text) = 0 Then
+            txtUKEIF_0.Value = 0
+            txtUKEIF_1.Value = 0
+            txtUKEIF_2.Value = 0
+            txtUKEIF_3.Value = 0
+            txtUKEIF_4.Value = 0
+            txtUKEIF_5.Value = 0
+            txtUKEIF_6.Value = 0
+        Else
+            txtUKEIF_0.Value = CDec(txtUKEI0T.Text) / CDec(txtUKEIT.Text)
+            ' Each period's share is that period's footer total divided by the seven-period total,
+            ' both read back from the footer text boxes' displayed Text. For example, a period
+            ' total of 250 against a total of 1,000 gives 0.25. Both texts must convert with CDec.
+            ' A group whose received amounts sum to 0 has no shares, and each shows 0.
+            txtUKEIF_1.Value = CDec(txtUKEI1T.Text) / CDec(txtUKEIT.Text)
+            txtUKEIF_2.Value = CDec(txtUKEI2T.Text) / CDec(txtUKEIT.Text)
+            txtUKEIF_3.Value = CDec(txtUKEI3T.Text) / CDec(txtUKEIT.Text)
+            txtUKEIF_4.Value = CDec(txtUKEI4T.Text) / CDec(txtUKEIT.Text)
+            txtUKEIF_5.Value = CDec(txtUKEI5T.Text) / CDec(txtUKEIT.Text)
+            txtUKEIF_6.Value = CDec(txtUKEI6T.Text) / CDec(txtUKEIT.Text)
+        End If
 
         '粗利比用
-        txtSORIF_0.Value = CDec(txtSORI0T.Text) / CDec(txtSORIT.Text)
-        ' Same rule for gross profit. The total here can be small or negative while single
-        ' periods are large, so shares can exceed 1 or be negative. For example, periods of
-        ' 400 and -100 give a total of 300, and 400 / 300 is about 1.33. A zero gross profit
-        ' total raises DivideByZeroException, as above.
-        txtSORIF_1.Value = CDec(txtSORI1T.Text) / CDec(txtSORIT.Text)
-        txtSORIF_2.Value = CDec(txtSORI2T.Text) / CDec(txtSORIT.Text)
-        txtSORIF_3.Value = CDec(txtSORI3T.Text) / CDec(txtSORIT.Text)
-        txtSORIF_4.Value = CDec(txtSORI4T.Text) / CDec(txtSORIT.Text)
-        txtSORIF_5.Value = CDec(txtSORI5T.Text) / CDec(txtSORIT.Text)
-        txtSORIF_6.Value = CDec(txtSORI6T.Text) / CDec(txtSORIT.Text)
+        If CDec(txtSORIT.Text) = 0 Then
+            txtSORIF_0.Value = 0
+            txtSORIF_1.Value = 0
+            txtSORIF_2.Value = 0
+            txtSORIF_3.Value = 0
+            txtSORIF_4.Value = 0
+            txtSORIF_5.Value = 0
+            txtSORIF_6.Value = 0
+        Else
+            txtSORIF_0.Value = CDec(txtSORI0T.Text) / CDec(txtSORIT.Text)
+            ' Same rule for gross profit. The total here can be small or negative while single
+            ' periods are large, so shares can exceed 1 or be negative. For example, periods of
+            ' 400 and -100 give a total of 300, and 400 / 300 is about 1.33. A zero gross profit
+            ' total gives shares of 0, as above.
+            txtSORIF_1.Value = CDec(txtSORI1T.Text) / CDec(txtSORIT.Text)
+            txtSORIF_2.Value = CDec(txtSORI2T.Text) / CDec(txtSORIT.Text)
+            txtSORIF_3.Value = CDec(txtSORI3T.Text) / CDec(txtSORIT.Text)
+            txtSORIF_4.Value = CDec(txtSORI4T.Text) / CDec(txtSORIT.Text)
+            txtSORIF_5.Value = CDec(txtSORI5T.Text) / CDec(txtSORIT.Text)
+            txtSORIF_6.Value = CDec(txtSORI6T.Text) / CDec(txtSORIT.Text)
+        End If
     End Sub
     ''' <summary>
     ''' 明細フォーマット時イベント
@@ -775,7 +794,7 @@ Public Class RptSK2514_Out
                             End If
                             dtbTitle.Rows.Add(drTitle)
                         End If
-                        If .gudt項目Data(i).mintFlag = enumFlag.SetumeiTxt Or .gudt項目Data(i).mintFlag = enumFlag.SetumeiTxt Then
+                        If .gudt項目Data(i).mintFlag = enumFlag.SetumeiTxt Or .gudt項目Data(i).mintFlag = enumFlag.SetumeiTxt2 Then
                             intJ = intJ + 1
                             drTitle = dtbTitle.NewRow()
                             drTitle("POSY") = .gudt項目Data(i).mintPosY

@@ -1236,9 +1236,9 @@ Public Class mFrmSK2514
                 mstrBumon = Bumon
             Next i
             ' The last group is written after the loop, because no change of department follows
-            ' it.
+            ' it. If that write fails, the function returns False.
             If fncCSV_Write_Item = True Then
-                Call FncItem_Write(mstrData, mintMax)
+                fncCSV_Write_Item = FncItem_Write(mstrData, mintMax)
                 ReDim gMainData(0)
             End If
 
@@ -1749,6 +1749,7 @@ Public Class mFrmSK2514
                 Case 17                             '設定
                     sym = New FrmSK2514_設定()
                     sym.ShowDialog()
+                    sym.Dispose()
                     sym = Nothing
                     .CntFP.cntsubFP_Disp(1)
                 Case 1              '終了処理
