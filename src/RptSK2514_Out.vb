@@ -12,7 +12,7 @@ Public Class RptSK2514_Out
     ''' Shading counter for detail rows. DataInitialize resets it to 0 before the first row is
     ''' formatted.
     ''' </summary>
-    Dim i As Integer = 1                                '行ナンバー
+    Dim mintRowNo As Integer = 1                        '行ナンバー
     Dim mintGyo As Integer                              '行
     Dim mintDataMax As Integer                          'ページデータMAX行
     ''' <summary>
@@ -353,7 +353,7 @@ Public Class RptSK2514_Out
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub RptMt0713_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
+    Private Sub RptSK2514_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
         '検索条件設定
         Call sub検索条件設定処理()
         ' フィールドの定義
@@ -389,7 +389,7 @@ Public Class RptSK2514_Out
 
         ' Restarts the shading counter, so the first detail row of this run is the first
         ' shaded row.
-        i = 0
+        mintRowNo = 0
 
         mintPage = 0                          'ページクリアー
         mintGyo = 0
@@ -414,7 +414,7 @@ Public Class RptSK2514_Out
     ''' <param name="sender"></param>
     ''' <param name="eArgs"></param>
     ''' <remarks></remarks>
-    Private Sub RptMt0713_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptSK2514_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
         ' Supplies one department record per call from gdtbMain, in table order. Every value
         ' is formatted as text here, and the period amounts are summed into the row totals.
@@ -544,14 +544,14 @@ Public Class RptSK2514_Out
         ' is built from the code and name labels after they are filled from the current
         ' record. This adds one table-of-contents entry per department, and duplicate codes
         ' produce duplicate entries.
-        If (i Mod 2 = 0) Then
+        If (mintRowNo Mod 2 = 0) Then
             Detail.BackColor = System.Drawing.Color.Gainsboro
         Else
             ' The same Detail section object formats every record. Without this reset, the
             ' gray fill of the previous row would carry over to the next one.
             Detail.BackColor = Nothing
         End If
-        i += 1
+        mintRowNo += 1
     End Sub
 #End Region
 
@@ -568,8 +568,6 @@ Public Class RptSK2514_Out
         Dim dtbTitle As New DataTable
         Dim dtbSortTitle As DataTable
         Dim strSortKey As String
-        ' This local i shadows the class field i used for row shading. The counter passed
-        ' ByRef below does not disturb the shading sequence.
         Dim i As Integer
 
         ' The sort key is the POSY column, ascending. The surrounding spaces are ignored by

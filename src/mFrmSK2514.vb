@@ -1165,7 +1165,7 @@ Public Class mFrmSK2514
 
     ''' <summary>
     ''' Writes the CSV body. Rows are grouped by consecutive BUMON, and each group becomes six lines
-    ''' through FncItem_Write. mstrBumon = 0 means no group is open yet. gMainData is used from
+    ''' through FncItem_Write. intBakBumon = 0 means no group is open yet. gMainData is used from
     ''' index 1; slot 0 is never filled. Example: rows (10,1), (10,2), (20,1) give a group of two
     ''' values for department 10, then a group of one value for 20.
     ''' </summary>
@@ -1175,19 +1175,19 @@ Public Class mFrmSK2514
         Dim dataRow As DataRow
         Dim intCnt As Integer
 
-        Dim mstrBumon As Integer = 0
-        Dim mstrData As String = ""
-        Dim mintMax As Integer = 0
+        Dim intBakBumon As Integer = 0
+        Dim strBumon As String = ""
+        Dim intMax As Integer = 0
 
         'ステータス出力
         intCnt = gdtbMain.Rows.Count
         i = 0
         fncCSV_Write_Item = True
 
-        mstrBumon = 0
-        mstrData = ""
+        intBakBumon = 0
+        strBumon = ""
         Bumon = 0
-        mintMax = 0
+        intMax = 0
 
         ReDim gMainData(0)
         With gFrmプリント範囲
@@ -1204,28 +1204,28 @@ Public Class mFrmSK2514
                 Bumon = dataRow("BUMON")
                 ' A change of department writes out the collected group before the new row is
                 ' stored. If that write fails, the loop stops and the function returns False.
-                If (mstrBumon <> 0 And (Bumon <> mstrBumon)) Then
-                    If FncItem_Write(mstrData, mintMax) = False Then
+                If (intBakBumon <> 0 And (Bumon <> intBakBumon)) Then
+                    If FncItem_Write(strBumon, intMax) = False Then
                         fncCSV_Write_Item = False
                         Exit For
                     Else
                         ReDim gMainData(0)
-                        mintMax = 0
-                        mstrBumon = 0
+                        intMax = 0
+                        intBakBumon = 0
                     End If
 
                 End If
 
-                mintMax = mintMax + 1
-                ReDim Preserve gMainData(mintMax)
+                intMax = intMax + 1
+                ReDim Preserve gMainData(intMax)
 
                 ' The group label is taken from its first row as code, colon, name. Example: code
                 ' 10 with name X gives "10:X".
-                If mintMax = 1 Then
-                    mstrData = Format(CInt(dataRow("BUMON")), "####0") & ":" & CStr(dataRow("BNAME"))
+                If intMax = 1 Then
+                    strBumon = Format(CInt(dataRow("BUMON")), "####0") & ":" & CStr(dataRow("BNAME"))
                 End If
 
-                With gMainData(mintMax)
+                With gMainData(intMax)
                     .decUrkei_W2 = dataRow("URKEI_W2")
                     .decUrkei_W1 = dataRow("URKEI_W1")
                     .decRosu = dataRow("ROSU")
@@ -1233,12 +1233,12 @@ Public Class mFrmSK2514
                     .decZaiko = dataRow("ZAIKO")
                     .decKaiten = dataRow("KAITEN")
                 End With
-                mstrBumon = Bumon
+                intBakBumon = Bumon
             Next i
             ' The last group is written after the loop, because no change of department follows
             ' it. If that write fails, the function returns False.
             If fncCSV_Write_Item = True Then
-                fncCSV_Write_Item = FncItem_Write(mstrData, mintMax)
+                fncCSV_Write_Item = FncItem_Write(strBumon, intMax)
                 ReDim gMainData(0)
             End If
 
@@ -1735,7 +1735,7 @@ Public Class mFrmSK2514
 
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
         Dim Frmプリント As New mFrmRptPrint
-        Dim sym As FrmSK2514_設定
+        Dim Frm設定 As FrmSK2514_設定
 
         With gFrmプリント範囲
             ' Every key first resets the progress bar (maximum 20, at 0) and clears the message
@@ -1747,10 +1747,10 @@ Public Class mFrmSK2514
             .CntFP.cntsubFP_Disp(5)
             Select Case e
                 Case 17                             '設定
-                    sym = New FrmSK2514_設定()
-                    sym.ShowDialog()
-                    sym.Dispose()
-                    sym = Nothing
+                    Frm設定 = New FrmSK2514_設定()
+                    Frm設定.ShowDialog()
+                    Frm設定.Dispose()
+                    Frm設定 = Nothing
                     .CntFP.cntsubFP_Disp(1)
                 Case 1              '終了処理
                     ' The operator may have been changed in the dialog. It is copied back here so
