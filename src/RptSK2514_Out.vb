@@ -418,8 +418,6 @@ Public Class RptSK2514_Out
 
         ' Supplies one department record per call from gdtbMain, in table order. Every value
         ' is formatted as text here, and the period amounts are summed into the row totals.
-        Dim intNum As Integer = 0
-
         Dim drMT010 As DataRow
         Dim dcmUKEIT As Decimal
         Dim dcmSORIT As Decimal
@@ -1118,15 +1116,14 @@ Public Class RptSK2514_Out
         ' Copies up to ten sorted condition rows into header slots 1 to 10. Each slot shows
         ' the caption and From value, plus the separator and To value when TOFLAG is 1. A slot
         ' with no row keeps its layout state.
-        Dim iRow As Integer
         Dim i As Integer
         Dim drTitleSet As DataRow
 
-        ' iRow is never assigned, so it is 0, and the loop walks rows 0 through intmax. intmax
-        ' is the last row index returned by Sub検索条件格納, not a count. With no conditions, intmax
-        ' is -1 and the loop body never runs. Only the first ten rows in POSY order have a
-        ' header slot; rows from index 10 on match no Case and are not printed.
-        For i = iRow To intmax
+        ' The loop walks rows 0 through intmax. intmax is the last row index returned by
+        ' Sub検索条件格納, not a count. With no conditions, intmax is -1 and the loop body never
+        ' runs. Only the first ten rows in POSY order have a header slot; rows from index 10 on
+        ' match no Case and are not printed.
+        For i = 0 To intmax
             drTitleSet = dtbTitle.Rows(i)
 
             Select Case i

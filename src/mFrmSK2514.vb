@@ -1038,7 +1038,6 @@ Public Class mFrmSK2514
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
         Dim Status As Integer
-        Dim strFILE As String
 
         With gFrmプリント範囲
             If gobjCommDB.FncGET_MSG(26, 26) = True Then            '処理を開始します。
@@ -1064,7 +1063,6 @@ Public Class mFrmSK2514
             gobjCommDB.pfcCSV_Write_Main()
 
             'キャンセルされた場合
-            strFILE = gobjCommDB.mstrCSV_Write_File_Name
             Status = gobjCommDB.mintCSV_Write_Status
 
             ' Status 0 means a file was chosen. Status 1 and 2 only show a message. Any other
@@ -1139,7 +1137,6 @@ Public Class mFrmSK2514
         Dim i As Integer
         Dim Bumon As Integer
         Dim dataRow As DataRow
-        Dim stritem(7) As String
         Dim intCnt As Integer
 
         intCnt = gdtbMain.Rows.Count
@@ -2050,17 +2047,17 @@ Public Class mFrmSK2514
 
             If gudt項目Data(16).mintFlag = 1 Then
                 '単品CD
-                If CStr(gFrmプリント範囲.txt品番From.Text.Trim()) = "" And CStr(gFrmプリント範囲.txt品番to.Text) >= "zzzzzzzzzzzzzzz" Then
+                If gFrmプリント範囲.txt品番From.Text.Trim() = "" And gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz" Then
                 Else
                     ' Product number is compared as text, and its range goes to gstrHINBANFrom/To
                     ' instead of lngFrom/lngTo.
                     .gPara基本(26).blnWhereFlag = True
                     If gudt項目Data(16).mintToTxtFlag = 1 Then
-                        .gstrHINBANFrom = CStr(gFrmプリント範囲.txt品番From.Text)
-                        .gstrHINBANTo = CStr(gFrmプリント範囲.txt品番to.Text)
+                        .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
+                        .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
                     Else
-                        .gstrHINBANFrom = CStr(gFrmプリント範囲.txt品番From.Text)
-                        .gstrHINBANTo = CStr(gFrmプリント範囲.txt品番From.Text)
+                        .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
+                        .gstrHINBANTo = gFrmプリント範囲.txt品番From.Text
                     End If
                 End If
             End If
@@ -2293,7 +2290,6 @@ Public Class mFrmSK2514
     '*	　備　考　：　
     '*********************************************************************************
     Private Function subPDFFile_Out() As Integer
-        Dim strFILE As String
         Dim Status As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -2305,7 +2301,6 @@ Public Class mFrmSK2514
         gobjCommDB.pfcCSV_Write_Main()
 
         'キャンセルされた場合
-        strFILE = gobjCommDB.mstrCSV_Write_File_Name
         Status = gobjCommDB.mintCSV_Write_Status
 
         If Status = 0 Then
@@ -2684,8 +2679,6 @@ Public Class mFrmSK2514
         Dim intCnt As Integer
 
         intCnt = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
-        Dim mstr店舗From As String = gFrmプリント範囲.txt店舗From.Text.Trim()
-        Dim mstr店舗To As String = gFrmプリント範囲.txt店舗To.Text.Trim()
 
         If gudt項目Data(1).mintFlag <> 0 Then
             If gintIni処理店舗 = 99999 Then
@@ -2703,7 +2696,7 @@ Public Class mFrmSK2514
                     gstrTENPO = gstrTENPO & " )"
 
                 Else
-                    gstrTENPO = " BETWEEN  " & Format(Val(mstr店舗From), "0") & " AND " & Format(Val(mstr店舗To), "0")
+                    gstrTENPO = " BETWEEN  " & Format(Val(gFrmプリント範囲.txt店舗From.Text.Trim()), "0") & " AND " & Format(Val(gFrmプリント範囲.txt店舗To.Text.Trim()), "0")
                 End If
             Else
                 gstrTENPO = " = " & gintIni処理店舗
