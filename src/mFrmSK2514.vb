@@ -544,74 +544,74 @@ Public Class mFrmSK2514
         Call sub各項目定義変換処理(stritem, 0)
         '店舗
         stritem = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(stritem, 1)
+        Call sub各項目定義変換処理(stritem, enumHead.店舗)
         '年月
         stritem = Split(mXml画面定義.Xml年月, ",")
-        Call sub各項目定義変換処理(stritem, 2)
+        Call sub各項目定義変換処理(stritem, enumHead.年月)
         '日付
         stritem = Split(mXml画面定義.Xml日付, ",")
-        Call sub各項目定義変換処理(stritem, 3)
+        Call sub各項目定義変換処理(stritem, enumHead.日付)
         '大分類
         stritem = Split(mXml画面定義.Xml大分類, ",")
-        Call sub各項目定義変換処理(stritem, 4)
+        Call sub各項目定義変換処理(stritem, enumHead.大分類)
         '分類
         stritem = Split(mXml画面定義.Xml分類, ",")
-        Call sub各項目定義変換処理(stritem, 5)
+        Call sub各項目定義変換処理(stritem, enumHead.分類)
         '部門
         stritem = Split(mXml画面定義.Xml部門, ",")
-        Call sub各項目定義変換処理(stritem, 6)
+        Call sub各項目定義変換処理(stritem, enumHead.部門)
         '仕入先
         stritem = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(stritem, 7)
+        Call sub各項目定義変換処理(stritem, enumHead.仕入先)
         'メーカー
         stritem = Split(mXml画面定義.Xmlメーカー, ",")
-        Call sub各項目定義変換処理(stritem, 8)
+        Call sub各項目定義変換処理(stritem, enumHead.メーカー)
         '商品
         stritem = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(stritem, 9)
+        Call sub各項目定義変換処理(stritem, enumHead.商品)
         '得意先
         stritem = Split(mXml画面定義.Xml得意先, ",")
-        Call sub各項目定義変換処理(stritem, 10)
+        Call sub各項目定義変換処理(stritem, enumHead.得意先)
         '担当者
         stritem = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(stritem, 11)
+        Call sub各項目定義変換処理(stritem, enumHead.担当者)
         'クラス
         stritem = Split(mXml画面定義.Xmlクラス, ",")
-        Call sub各項目定義変換処理(stritem, 12)
+        Call sub各項目定義変換処理(stritem, enumHead.クラス)
         '委託
         stritem = Split(mXml画面定義.Xml委託, ",")
-        Call sub各項目定義変換処理(stritem, 13)
+        Call sub各項目定義変換処理(stritem, enumHead.委託)
         'レポート
         stritem = Split(mXml画面定義.Xmlレポート, ",")
-        Call sub各項目定義変換処理(stritem, 14)
+        Call sub各項目定義変換処理(stritem, enumHead.レポート)
         'レジ
         stritem = Split(mXml画面定義.Xmlレジ, ",")
-        Call sub各項目定義変換処理(stritem, 15)
+        Call sub各項目定義変換処理(stritem, enumHead.レジ)
         '品番
         stritem = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(stritem, 16)
+        Call sub各項目定義変換処理(stritem, enumHead.品番)
         'カラー
         stritem = Split(mXml画面定義.Xmlカラー, ",")
-        Call sub各項目定義変換処理(stritem, 17)
+        Call sub各項目定義変換処理(stritem, enumHead.カラー)
         'サイズ
         stritem = Split(mXml画面定義.Xmlサイズ, ",")
-        Call sub各項目定義変換処理(stritem, 18)
+        Call sub各項目定義変換処理(stritem, enumHead.サイズ)
         '季節
         stritem = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(stritem, 19)
+        Call sub各項目定義変換処理(stritem, enumHead.季節)
         '年月日
         stritem = Split(mXml画面定義.Xml年月日, ",")
-        Call sub各項目定義変換処理(stritem, 20)
+        Call sub各項目定義変換処理(stritem, enumHead.年月日)
         '年月日２
         stritem = Split(mXml画面定義.Xml年月日２, ",")
-        Call sub各項目定義変換処理(stritem, 21)
+        Call sub各項目定義変換処理(stritem, enumHead.年月日２)
         '年月日３
         stritem = Split(mXml画面定義.Xml年月日３, ",")
-        Call sub各項目定義変換処理(stritem, 22)
+        Call sub各項目定義変換処理(stritem, enumHead.年月日３)
 
         '年月日４
         stritem = Split(mXml画面定義.Xml年月日４, ",")
-        Call sub各項目定義変換処理(stritem, 23)
+        Call sub各項目定義変換処理(stritem, enumHead.年月日４)
 
 
         'チェックボックス項目Data
@@ -795,7 +795,7 @@ Public Class mFrmSK2514
 
         ' Slot 16 (product number) keeps its range as text, because its upper limit is letters.
         ' All other slots hold numbers.
-        If intI = 16 Then
+        If intI = enumHead.品番 Then
             gudt項目Data(intNo).mstrInitFrom = strData(13)                  '初期表示
             gudt項目Data(intNo).mstrInitTo = strData(14).Trim               '終了項目 での使用 
         Else
@@ -899,7 +899,7 @@ Public Class mFrmSK2514
             ' when the store item's flag is 1. Otherwise it goes to the period box and the free
             ' store selection opens. A fixed store starts on the date box.
             If gintIni処理店舗 = 99999 Then
-                If .gudt項目Data(1).mintFlag = 1 Then
+                If .gudt項目Data(enumHead.店舗).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
                     Call .txt年月日From.Focus()
@@ -1817,14 +1817,14 @@ Public Class mFrmSK2514
             '-----------------------------------------------------------------------------
 
             '店舗
-            If gudt項目Data(1).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.店舗).mintFlag <> 0 Then
                 ' With processing store 99999 the user picks the stores. Otherwise the filter is
                 ' fixed to the configured store. Only this item sets the where flag to False
                 ' explicitly.
                 If gintIni処理店舗 = 99999 Then
 
-                    If gudt項目Data(1).mintFlag = 10 Or _
-                       gudt項目Data(1).mintFlag = 11 Then
+                    If gudt項目Data(enumHead.店舗).mintFlag = enumFlag.SetumeiTxt Or _
+                       gudt項目Data(enumHead.店舗).mintFlag = enumFlag.SetumeiTxt2 Then
                         Call sub店舗_範囲_To_集計()
                     Else
                         If CLng(gFrmプリント範囲.txt店舗From.Text) = 0 And CLng(gFrmプリント範囲.txt店舗To.Text) >= 99999 Then
@@ -1842,12 +1842,12 @@ Public Class mFrmSK2514
                 End If
             End If
             '大分類
-            If gudt項目Data(4).mintFlag = 1 Then
+            If gudt項目Data(enumHead.大分類).mintFlag = 1 Then
 
                 If CLng(gFrmプリント範囲.txt大分類From.Text) = 0 And CLng(gFrmプリント範囲.txt大分類To.Text) >= 9999 Then
                 Else
                     .gPara基本(4).blnWhereFlag = True
-                    If gudt項目Data(4).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.大分類).mintToTxtFlag = 1 Then
                         .gPara基本(4).lngFrom = CLng(gFrmプリント範囲.txt大分類From.Text)
                         .gPara基本(4).lngTo = CLng(gFrmプリント範囲.txt大分類To.Text)
                     Else
@@ -1857,12 +1857,12 @@ Public Class mFrmSK2514
                 End If
             End If
             '分類
-            If gudt項目Data(5).mintFlag = 1 Then
+            If gudt項目Data(enumHead.分類).mintFlag = 1 Then
 
                 If CLng(gFrmプリント範囲.txt分類From.Text) = 0 And CLng(gFrmプリント範囲.txt分類To.Text) >= 9999 Then
                 Else
                     .gPara基本(5).blnWhereFlag = True
-                    If gudt項目Data(5).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.分類).mintToTxtFlag = 1 Then
                         .gPara基本(5).lngFrom = CLng(gFrmプリント範囲.txt分類From.Text)
                         .gPara基本(5).lngTo = CLng(gFrmプリント範囲.txt分類To.Text)
                     Else
@@ -1872,16 +1872,16 @@ Public Class mFrmSK2514
                 End If
             End If
             '部門
-            If gudt項目Data(6).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.部門).mintFlag <> 0 Then
 
-                If gudt項目Data(6).mintFlag = 10 Or _
-                   gudt項目Data(6).mintFlag = 11 Then
+                If gudt項目Data(enumHead.部門).mintFlag = enumFlag.SetumeiTxt Or _
+                   gudt項目Data(enumHead.部門).mintFlag = enumFlag.SetumeiTxt2 Then
                     Call sub部門_範囲_To_集計()
                 Else
                     If CLng(gFrmプリント範囲.txt部門From.Text) = 0 And CLng(gFrmプリント範囲.txt部門To.Text) >= 9999 Then
                     Else
                         .gPara基本(6).blnWhereFlag = True
-                        If gudt項目Data(6).mintToTxtFlag = 1 Then
+                        If gudt項目Data(enumHead.部門).mintToTxtFlag = 1 Then
                             .gPara基本(6).lngFrom = CLng(gFrmプリント範囲.txt部門From.Text)
                             .gPara基本(6).lngTo = CLng(gFrmプリント範囲.txt部門To.Text)
                         Else
@@ -1892,16 +1892,16 @@ Public Class mFrmSK2514
                 End If
             End If
             '仕入先
-            If gudt項目Data(7).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.仕入先).mintFlag <> 0 Then
 
-                If gudt項目Data(7).mintFlag = 10 Or _
-                   gudt項目Data(7).mintFlag = 11 Then
+                If gudt項目Data(enumHead.仕入先).mintFlag = enumFlag.SetumeiTxt Or _
+                   gudt項目Data(enumHead.仕入先).mintFlag = enumFlag.SetumeiTxt2 Then
                     Call sub仕入先_範囲_To_集計()
                 Else
                     If CLng(gFrmプリント範囲.txt仕入先From.Text) = 0 And CLng(gFrmプリント範囲.txt仕入先To.Text) >= 999999 Then
                     Else
                         .gPara基本(7).blnWhereFlag = True
-                        If gudt項目Data(7).mintToTxtFlag = 1 Then
+                        If gudt項目Data(enumHead.仕入先).mintToTxtFlag = 1 Then
                             .gPara基本(7).lngFrom = CLng(gFrmプリント範囲.txt仕入先From.Text)
                             .gPara基本(7).lngTo = CLng(gFrmプリント範囲.txt仕入先To.Text)
                         Else
@@ -1912,16 +1912,16 @@ Public Class mFrmSK2514
                 End If
             End If
             'メーカー
-            If gudt項目Data(8).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.メーカー).mintFlag <> 0 Then
 
-                If gudt項目Data(8).mintFlag = 10 Or _
-                   gudt項目Data(8).mintFlag = 11 Then
+                If gudt項目Data(enumHead.メーカー).mintFlag = enumFlag.SetumeiTxt Or _
+                   gudt項目Data(enumHead.メーカー).mintFlag = enumFlag.SetumeiTxt2 Then
                     Call subメーカー_範囲_To_集計()
                 Else
                     If CLng(gFrmプリント範囲.txtメーカーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtメーカーTo.Text) >= 999999999 Then
                     Else
                         .gPara基本(8).blnWhereFlag = True
-                        If gudt項目Data(8).mintToTxtFlag = 1 Then
+                        If gudt項目Data(enumHead.メーカー).mintToTxtFlag = 1 Then
                             .gPara基本(8).lngFrom = CLng(gFrmプリント範囲.txtメーカーFrom.Text)
                             .gPara基本(8).lngTo = CLng(gFrmプリント範囲.txtメーカーTo.Text)
                         Else
@@ -1932,12 +1932,12 @@ Public Class mFrmSK2514
                 End If
             End If
             'クラス
-            If gudt項目Data(12).mintFlag = 1 Then
+            If gudt項目Data(enumHead.クラス).mintFlag = 1 Then
                 '単品CD
                 If CLng(gFrmプリント範囲.txtクラスFrom.Text) = 0 And CLng(gFrmプリント範囲.txtクラスTo.Text) >= 9999 Then
                 Else
                     .gPara基本(9).blnWhereFlag = True
-                    If gudt項目Data(12).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.クラス).mintToTxtFlag = 1 Then
                         .gPara基本(9).lngFrom = CLng(gFrmプリント範囲.txtクラスFrom.Text)
                         .gPara基本(9).lngTo = CLng(gFrmプリント範囲.txtクラスTo.Text)
                     Else
@@ -1948,12 +1948,12 @@ Public Class mFrmSK2514
             End If
             '商品
 
-            If gudt項目Data(9).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.商品).mintFlag <> 0 Then
                 '単品CD
                 If CLng(gFrmプリント範囲.txt商品From.Text) = 0 And CLng(gFrmプリント範囲.txt商品To.Text) >= 9999999999999 Then
                 Else
                     .gPara基本(10).blnWhereFlag = True
-                    If gudt項目Data(9).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.商品).mintToTxtFlag = 1 Then
                         .gPara基本(10).lngFrom = CLng(gFrmプリント範囲.txt商品From.Text)
                         .gPara基本(10).lngTo = CLng(gFrmプリント範囲.txt商品To.Text)
                     Else
@@ -1963,12 +1963,12 @@ Public Class mFrmSK2514
                 End If
             End If
             '担当者
-            If gudt項目Data(11).mintFlag = 1 Then
+            If gudt項目Data(enumHead.担当者).mintFlag = 1 Then
                 '単品CD
                 If CLng(gFrmプリント範囲.txt担当者From.Text) = 0 And CLng(gFrmプリント範囲.txt担当者To.Text) >= 9999999999999 Then
                 Else
                     .gPara基本(11).blnWhereFlag = True
-                    If gudt項目Data(11).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.担当者).mintToTxtFlag = 1 Then
                         .gPara基本(11).lngFrom = CLng(gFrmプリント範囲.txt担当者From.Text)
                         .gPara基本(11).lngTo = CLng(gFrmプリント範囲.txt担当者To.Text)
                     Else
@@ -1979,12 +1979,12 @@ Public Class mFrmSK2514
             End If
 
             '得意先
-            If gudt項目Data(10).mintFlag = 1 Then
+            If gudt項目Data(enumHead.得意先).mintFlag = 1 Then
                 '単品CD
                 If CLng(gFrmプリント範囲.txt得意先From.Text) = 0 And CLng(gFrmプリント範囲.txt得意先To.Text) >= 9999999999999 Then
                 Else
                     .gPara基本(12).blnWhereFlag = True
-                    If gudt項目Data(10).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.得意先).mintToTxtFlag = 1 Then
                         .gPara基本(12).lngFrom = CLng(gFrmプリント範囲.txt得意先From.Text)
                         .gPara基本(12).lngTo = CLng(gFrmプリント範囲.txt得意先To.Text)
                     Else
@@ -1994,14 +1994,14 @@ Public Class mFrmSK2514
                 End If
             End If
             '委託
-            If gudt項目Data(13).mintFlag = 1 Then
+            If gudt項目Data(enumHead.委託).mintFlag = 1 Then
 
                 ' Here only a To of exactly 999999999 counts as "all"; the other items test with
                 ' >=.
                 If CLng(gFrmプリント範囲.txt委託From.Text) = 0 And CLng(gFrmプリント範囲.txt委託To.Text) = 999999999 Then
                 Else
                     .gPara基本(19).blnWhereFlag = True
-                    If gudt項目Data(13).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.委託).mintToTxtFlag = 1 Then
                         .gPara基本(19).lngFrom = CLng(gFrmプリント範囲.txt委託From.Text)
                         .gPara基本(19).lngTo = CLng(gFrmプリント範囲.txt委託To.Text)
                     Else
@@ -2012,12 +2012,12 @@ Public Class mFrmSK2514
             End If
 
             'レポート
-            If gudt項目Data(14).mintFlag = 1 Then
+            If gudt項目Data(enumHead.レポート).mintFlag = 1 Then
 
                 If CLng(gFrmプリント範囲.txtレポートFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレポートTo.Text) >= 9999 Then
                 Else
                     .gPara基本(15).blnWhereFlag = True
-                    If gudt項目Data(14).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.レポート).mintToTxtFlag = 1 Then
                         .gPara基本(15).lngFrom = CLng(gFrmプリント範囲.txtレポートFrom.Text)
                         .gPara基本(15).lngTo = CLng(gFrmプリント範囲.txtレポートTo.Text)
                     Else
@@ -2028,12 +2028,12 @@ Public Class mFrmSK2514
             End If
 
             'レジ
-            If gudt項目Data(15).mintFlag = 1 Then
+            If gudt項目Data(enumHead.レジ).mintFlag = 1 Then
 
                 If CLng(gFrmプリント範囲.txtレジFrom.Text) = 0 And CLng(gFrmプリント範囲.txtレジTo.Text) >= 9999 Then
                 Else
                     .gPara基本(20).blnWhereFlag = True
-                    If gudt項目Data(15).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.レジ).mintToTxtFlag = 1 Then
                         .gPara基本(20).lngFrom = CLng(gFrmプリント範囲.txtレジFrom.Text)
                         .gPara基本(20).lngTo = CLng(gFrmプリント範囲.txtレジTo.Text)
                     Else
@@ -2045,14 +2045,14 @@ Public Class mFrmSK2514
 
             '品番
 
-            If gudt項目Data(16).mintFlag = 1 Then
+            If gudt項目Data(enumHead.品番).mintFlag = 1 Then
                 '単品CD
                 If gFrmプリント範囲.txt品番From.Text.Trim() = "" And gFrmプリント範囲.txt品番to.Text >= "zzzzzzzzzzzzzzz" Then
                 Else
                     ' Product number is compared as text, and its range goes to gstrHINBANFrom/To
                     ' instead of lngFrom/lngTo.
                     .gPara基本(26).blnWhereFlag = True
-                    If gudt項目Data(16).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.品番).mintToTxtFlag = 1 Then
                         .gstrHINBANFrom = gFrmプリント範囲.txt品番From.Text
                         .gstrHINBANTo = gFrmプリント範囲.txt品番to.Text
                     Else
@@ -2062,12 +2062,12 @@ Public Class mFrmSK2514
                 End If
             End If
             'カラー
-            If gudt項目Data(17).mintFlag = 1 Then
+            If gudt項目Data(enumHead.カラー).mintFlag = 1 Then
                 '単品CD
                 If CLng(gFrmプリント範囲.txtカラーFrom.Text) = 0 And CLng(gFrmプリント範囲.txtカラーTo.Text) >= 999 Then
                 Else
                     .gPara基本(27).blnWhereFlag = True
-                    If gudt項目Data(17).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.カラー).mintToTxtFlag = 1 Then
                         .gPara基本(27).lngFrom = CLng(gFrmプリント範囲.txtカラーFrom.Text)
                         .gPara基本(27).lngTo = CLng(gFrmプリント範囲.txtカラーTo.Text)
                     Else
@@ -2078,13 +2078,13 @@ Public Class mFrmSK2514
             End If
             'サイズ
 
-            If gudt項目Data(18).mintFlag = 1 Then
+            If gudt項目Data(enumHead.サイズ).mintFlag = 1 Then
                 '初期表示        <-----パラメータなし
                 '範囲        <----では終了パラメーターあり
                 If CLng(gFrmプリント範囲.txtサイズFrom.Text) = 0 And CLng(gFrmプリント範囲.txtサイズTo.Text) >= 999 Then
                 Else
                     .gPara基本(28).blnWhereFlag = True
-                    If gudt項目Data(18).mintToTxtFlag = 1 Then
+                    If gudt項目Data(enumHead.サイズ).mintToTxtFlag = 1 Then
                         .gPara基本(28).lngFrom = CLng(gFrmプリント範囲.txtサイズFrom.Text)
                         .gPara基本(28).lngTo = CLng(gFrmプリント範囲.txtサイズTo.Text)
                     Else
@@ -2094,16 +2094,16 @@ Public Class mFrmSK2514
                 End If
             End If
             '季節
-            If gudt項目Data(19).mintFlag <> 0 Then
+            If gudt項目Data(enumHead.季節).mintFlag <> 0 Then
 
-                If gudt項目Data(19).mintFlag = 10 Or _
-                   gudt項目Data(19).mintFlag = 11 Then
+                If gudt項目Data(enumHead.季節).mintFlag = enumFlag.SetumeiTxt Or _
+                   gudt項目Data(enumHead.季節).mintFlag = enumFlag.SetumeiTxt2 Then
                     Call sub季節_範囲_To_集計()
                 Else
                     If CLng(gFrmプリント範囲.txt季節From.Text) = 0 And CLng(gFrmプリント範囲.txt季節To.Text) >= 999 Then
                     Else
                         .gPara基本(29).blnWhereFlag = True
-                        If gudt項目Data(19).mintToTxtFlag = 1 Then
+                        If gudt項目Data(enumHead.季節).mintToTxtFlag = 1 Then
                             .gPara基本(29).lngFrom = CLng(gFrmプリント範囲.txt季節From.Text)
                             .gPara基本(29).lngTo = CLng(gFrmプリント範囲.txt季節To.Text)
                         Else
@@ -2680,10 +2680,10 @@ Public Class mFrmSK2514
 
         intCnt = gFrmプリント範囲.gFrm店舗選択.mintTenpo_Max
 
-        If gudt項目Data(1).mintFlag <> 0 Then
+        If gudt項目Data(enumHead.店舗).mintFlag <> 0 Then
             If gintIni処理店舗 = 99999 Then
-                If gudt項目Data(1).mintFlag = 10 Or _
-                    gudt項目Data(1).mintFlag = 11 Then        '店舗自由指定
+                If gudt項目Data(enumHead.店舗).mintFlag = enumFlag.SetumeiTxt Or _
+                    gudt項目Data(enumHead.店舗).mintFlag = enumFlag.SetumeiTxt2 Then        '店舗自由指定
 
                     ' Example: ticks on stores 3 and 12 give "IN ( 0  , 3 , 12 )".
                     gstrTENPO = "IN ( 0 "
